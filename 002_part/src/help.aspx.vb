@@ -1,0 +1,4 @@
+Partial Class admin_bc_ksMeg_help
+    Inherits System.Web.UI.Page
+
+End Class

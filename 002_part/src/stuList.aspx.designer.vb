@@ -1,0 +1,50 @@
+Option Strict On
+Option Explicit On
+
+Partial Public Class admin_bc_ksMeg_stuList
+
+    '''<summary>
+    '''Head1 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成。
+    '''修改它之前，请将控件声明从设计器文件移动到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents Head1 As Global.System.Web.UI.HtmlControls.HtmlHead
+
+    '''<summary>
+    '''Button2 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成。
+    '''修改它之前，请将控件声明从设计器文件移动到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents Button2 As Global.System.Web.UI.WebControls.Button
+
+    '''<summary>
+    '''drpKscc 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成。
+    '''修改它之前，请将控件声明从设计器文件移动到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents drpKscc As Global.System.Web.UI.WebControls.DropDownList
+
+    '''<summary>
+    '''GridView1 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成。
+    '''修改它之前，请将控件声明从设计器文件移动到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents GridView1 As Global.System.Web.UI.WebControls.GridView
+
+    '''<summary>
+    '''form1 控件。
+    '''</summary>
+    '''<remarks>
+    '''自动生成。
+    '''修改它之前，请将控件声明从设计器文件移动到代码隐藏文件。
+    '''</remarks>
+    Protected WithEvents form1 As Global.System.Web.UI.HtmlControls.HtmlForm
+End Class

@@ -2,7 +2,7 @@ Imports System.Data
 Imports System.Data.OleDb
 
 
-Partial Class _Default
+Partial Public Class _Default
     Inherits System.Web.UI.Page
     Protected WithEvents txtStuNo As System.Web.UI.WebControls.TextBox
     Protected WithEvents txtStuName As System.Web.UI.WebControls.TextBox

@@ -1,8 +1,9 @@
 ' Stand-in for the Jet OLE DB provider (Microsoft.Jet.OLEDB.4.0), which can't be had here.
 ' These System.Data.OleDb classes, with only the members CMyDbCtrl calls, hand the work on to
 ' Mono.Data.Sqlite: the file named by the connection string's Data Source is an SQLite database.
-' The SQL runs as written, but for Jet's "select top N ..." that becomes "select ... limit N",
-' and the Jet functions the pages' SQL calls (rnd, timer, int, cstr, right, now) are defined here.
+' The SQL runs as written, but for Jet's "select top N ..." that becomes "select ... limit N" and
+' Right(...) that becomes "right"(...); the Jet functions the pages' SQL calls (rnd, timer, int,
+' cstr, right, now) are defined here.
 ' It is compiled into 005_part, so it stands in front of System.Data's own OleDb classes.
 Imports System.Text.RegularExpressions
 Imports Mono.Data.Sqlite
@@ -39,7 +40,9 @@ Namespace System.Data.OleDb
 
         Friend Function Prepared() As SqliteCommand
             Inner.Connection = Connection.Inner
-            Inner.CommandText = Regex.Replace(CommandText, "^\s*select\s+top\s+(\d+)\s+(.*)$", "select $2 limit $1", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+            Dim sql = Regex.Replace(CommandText, "^\s*select\s+top\s+(\d+)\s+(.*)$", "select $2 limit $1", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+            ' RIGHT is a keyword of SQLite (right join), so a call of Jet's Right names it quoted.
+            Inner.CommandText = Regex.Replace(sql, "\bright\s*\(", """right""(", RegexOptions.IgnoreCase)
             Return Inner
         End Function
 

@@ -89,14 +89,14 @@ Partial Public Class _Default
                     Session("stuPhoto") = "~/upload/stuPhotos/" + dt.Rows(0)("stuPhoto")
                 End If
 
-                Session("ksCcID") = dtKscc.Rows(0)("ksCcID")
-                Session("ksjID") = dtKscc.Rows(0)("ksjID")
-                Session("ksjName") = dtKscc.Rows(0)("ksjName")
-                Session("ksCcName") = dtKscc.Rows(0)("ksCcName")
-                Session("kcName") = dtKscc.Rows(0)("kcName")
-                Session("beginTime") = dtKscc.Rows(0)("beginTime")
-                Session("minutes") = dtKscc.Rows(0)("minutes")
-                Session("ksjXz") = dtKscc.Rows(0)("ksjXz")
+                Session("ksCcID") = dt.Rows(0)("ksCcID")
+                Session("ksjID") = dt.Rows(0)("ksjID")
+                Session("ksjName") = dt.Rows(0)("ksjName")
+                Session("ksCcName") = dt.Rows(0)("ksCcName")
+                Session("kcName") = dt.Rows(0)("kcName")
+                Session("beginTime") = dt.Rows(0)("beginTime")
+                Session("minutes") = dt.Rows(0)("minutes")
+                Session("ksjXz") = dt.Rows(0)("ksjXz")
 
                 '每次登录都清空，然后再写入到cookie
                 Response.Cookies("stuInfo").Expires = Now.AddDays(-1)

@@ -63,6 +63,25 @@ Public Class CMyDbCtrl
         End Try
     End Function
 
+    ''' <summary>
+    ''' Runs sql with each ? taking the next of values, in order.
+    ''' </summary>
+    Public Function ExecuteNonQuery(ByVal sql As String, ByVal ParamArray values() As Object) As Integer
+        open()
+        Try
+            cmd.CommandText = sql
+            For Each value As Object In values
+                cmd.Parameters.AddWithValue("", value)
+            Next
+            Return cmd.ExecuteNonQuery()
+        Catch ex As Exception
+            Return -1
+        Finally
+            cmd.Parameters.Clear()
+            close()
+        End Try
+    End Function
+
     Public Function ExecuteScalar(ByVal sql As String) As Object
         open()
         Try

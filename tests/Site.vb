@@ -96,6 +96,11 @@ Public Class Browser
         Return Html
     End Function
 
+    Public Function LogIn(ByVal stuKsNo As String, ByVal stuName As String, Optional ByVal page As String = "default.aspx") As String
+        Open(page)
+        Return Submit("txtStuNo=" & stuKsNo, "txtStuName=" & stuName, "hidCName=pc1", "ibtnLg.x=1", "ibtnLg.y=1")
+    End Function
+
     ''' <summary>
     ''' Posts the form of the page last opened, fields given as "name=value".
     ''' </summary>

@@ -1,1 +1,1 @@
-<%@ Page AutoEventWireup="false" Inherits="saveAnswer" %>
+<%@ Page AutoEventWireup="false" Inherits="saveAnswer" ValidateRequest="false" %>

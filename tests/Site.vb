@@ -102,16 +102,37 @@ Public Class Browser
     End Function
 
     ''' <summary>
+    ''' Logs in as the admin, reading the picture code as a person would: by its looks.
+    ''' </summary>
+    Public Function AdminLogIn(ByVal pwd As String, Optional ByVal wrongCode As Boolean = False) As String
+        Open("/admin_bc/login.aspx")
+        Dim page = Html, picture As Byte()
+        Using web As New WebClient
+            web.Headers.Add(HttpRequestHeader.Cookie, cookies.GetCookieHeader(Url))
+            picture = web.DownloadData(New Uri(Url, "checkcode.aspx"))
+        End Using
+        Dim code = Enumerable.Range(1000, 9000).First(Function(c) admin_bc_checkcode.Picture(c.ToString).SequenceEqual(picture))
+        Html = page
+        Return Submit("txtAdminPwd=" & pwd, "txtCheckcodes=" & If(wrongCode, code + 1, code), "Button1=登录")
+    End Function
+
+    Public Function PostBack(ByVal target As String, ByVal argument As String, ParamArray fields() As String) As String
+        Return Submit(fields.Concat({"__EVENTTARGET=" & target, "__EVENTARGUMENT=" & argument}).ToArray)
+    End Function
+
+    ''' <summary>
     ''' Posts the form of the page last opened, fields given as "name=value".
     ''' </summary>
     Public Function Submit(ParamArray fields() As String) As String
-        Dim values = Regex.Matches(Html, "<input type=""hidden"" name=""(__\w+)"" id=""\w+"" value=""([^""]*)""").Cast(Of Match).
-            Select(Function(m) m.Groups(1).Value & "=" & Uri.EscapeDataString(WebUtility.HtmlDecode(m.Groups(2).Value))).ToList
+        Dim values As New Dictionary(Of String, String)
+        For Each m As Match In Regex.Matches(Html, "<input type=""hidden"" name=""(__\w+)"" id=""\w+"" value=""([^""]*)""")
+            values(m.Groups(1).Value) = WebUtility.HtmlDecode(m.Groups(2).Value)
+        Next
         For Each f In fields
             Dim i = f.IndexOf("="c)
-            values.Add(f.Substring(0, i) & "=" & Uri.EscapeDataString(f.Substring(i + 1)))
+            values(f.Substring(0, i)) = f.Substring(i + 1)
         Next
         Dim action = WebUtility.HtmlDecode(Regex.Match(Html, "<form [^>]*action=""([^""]*)""").Groups(1).Value)
-        Return Open(action, String.Join("&", values))
+        Return Open(action, String.Join("&", values.Select(Function(v) v.Key & "=" & Uri.EscapeDataString(v.Value))))
     End Function
 End Class

@@ -1,0 +1,1 @@
+<%@ Page AutoEventWireup="false" Inherits="myCPanel_lib_checkIsLogin" %>

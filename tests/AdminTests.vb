@@ -12,6 +12,8 @@ Public Class AdminTests
     Public Sub LoginNeedsTheCodeAndThePassword()
         b.Open("/admin_bc/ksMeg/ksccList.aspx")
         Assert.Equal("/admin_bc/login.aspx", b.Url.AbsolutePath)
+        b.AdminLogIn("")
+        Assert.Contains("alert('管理员密码不能为空！');", b.Html)
         b.AdminLogIn("admin", wrongCode:=True)
         Assert.Contains("alert('验证码错误!');", b.Html)
         b.AdminLogIn("nimda")

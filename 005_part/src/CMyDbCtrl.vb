@@ -67,18 +67,13 @@ Public Class CMyDbCtrl
     ''' Runs sql with each ? taking the next of values, in order.
     ''' </summary>
     Public Function ExecuteNonQuery(ByVal sql As String, ByVal ParamArray values() As Object) As Integer
-        open()
+        For Each value As Object In values
+            cmd.Parameters.AddWithValue("", value)
+        Next
         Try
-            cmd.CommandText = sql
-            For Each value As Object In values
-                cmd.Parameters.AddWithValue("", value)
-            Next
-            Return cmd.ExecuteNonQuery()
-        Catch ex As Exception
-            Return -1
+            Return ExecuteNonQuery(sql)
         Finally
             cmd.Parameters.Clear()
-            close()
         End Try
     End Function
 

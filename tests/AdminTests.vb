@@ -21,6 +21,26 @@ Public Class AdminTests
         b.AdminLogIn("admin")
         Assert.Equal("/admin_bc/default.aspx", b.Url.AbsolutePath)
         Assert.Contains("期末考试第二场", b.Open("ksMeg/ksccList.aspx"))
+        ' A session that was never shown a picture code has none to match.
+        Dim noCode As New Browser
+        noCode.Open("/admin_bc/login.aspx")
+        noCode.Submit("txtAdminPwd=admin", "txtCheckcodes=", "Button1=登录")
+        Assert.Contains("alert('验证码错误!');", noCode.Html)
+    End Sub
+
+    <Fact>
+    Public Sub LoginCookieOutlivesTheSessionWithoutThePassword()
+        Site.Sql("update tb_option set webLoginPwd='pw42'")
+        b.AdminLogIn("pw42")
+        Dim cookie = b.Cookies.GetCookies(New Uri(Site.Base))("adminInfo")
+        Assert.DoesNotContain("pw42", cookie.Value)
+        Dim later As New Browser
+        later.Cookies.Add(cookie)
+        Assert.Contains("期末考试第二场", later.Open("/admin_bc/ksMeg/ksccList.aspx"))
+        Dim forged As New Browser
+        forged.Cookies.Add(New Cookie("adminInfo", "adminName=a&adminID=1&adminPwd=b", "/", "127.0.0.1"))
+        forged.Open("/admin_bc/ksMeg/ksccList.aspx")
+        Assert.Equal("/admin_bc/login.aspx", forged.Url.AbsolutePath)
     End Sub
 
     <Fact>

@@ -76,7 +76,7 @@ End Class
 ''' A user's browser: keeps the cookies and posts a page's form back with its hidden fields.
 ''' </summary>
 Public Class Browser
-    Private ReadOnly cookies As New CookieContainer
+    Public ReadOnly Cookies As New CookieContainer
     Public Url As Uri
     Public Html As String
 

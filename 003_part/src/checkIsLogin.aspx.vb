@@ -13,7 +13,7 @@ Partial Public Class myCPanel_lib_checkIsLogin
             If Request.Cookies("adminInfo") Is Nothing Then
                 Response.Redirect("/admin_bc/login.aspx")
             Else
-                If Request.Cookies("adminInfo")("adminName") Is Nothing Or Request.Cookies("adminInfo")("adminID") Is Nothing Or Request.Cookies("adminInfo")("adminPwd") Is Nothing Then
+                If Request.Cookies("adminInfo")("adminName") Is Nothing Or Request.Cookies("adminInfo")("adminID") Is Nothing Or Request.Cookies("adminInfo")("adminPwd") Is Nothing OrElse Application("adminToken") Is Nothing OrElse Request.Cookies("adminInfo")("adminPwd") <> CStr(Application("adminToken")) Then
                     Response.Redirect("/admin_bc/login.aspx")
                 Else
                     Session("adminName") = Request.Cookies("adminInfo")("adminName")

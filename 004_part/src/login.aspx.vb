@@ -10,18 +10,20 @@ Partial Public Class admin_bc_login
             megInfo = "alert('管理员密码" & chkResult & "');"
             Exit Sub
         End If
-        If txtCheckcodes.Text <> Session("checkcodes") Then
+        If Session("checkcodes") Is Nothing OrElse txtCheckcodes.Text <> Session("checkcodes") Then
             megInfo = "alert('验证码错误!');"
             txtCheckcodes.Focus()
             Exit Sub
         End If
         Dim adminPwd As String = accdb.ExecuteScalar("select top 1 webLoginPwd from tb_option").ToString.Trim.Trim
         If adminPwd = txtAdminPwd.Text Then
-            Session("adminName") = txtAdminPwd.Text
+            Session("adminName") = "admin"
             Session("adminPwd") = txtAdminPwd.Text
             Session("adminID") = "1"
+            '登录凭据只存在服务器端，cookie中只放本次登录的随机令牌，由checkIsLogin核对
+            Application("adminToken") = Guid.NewGuid().ToString("N")
             Response.Cookies("adminInfo").Item("adminName") = CStr(Session("adminName"))
-            Response.Cookies("adminInfo").Item("adminPwd") = CStr(Session("adminPwd"))
+            Response.Cookies("adminInfo").Item("adminPwd") = CStr(Application("adminToken"))
             Response.Cookies("adminInfo").Item("adminID") = CStr(Session("adminID"))
             Response.Redirect("default.aspx")
         Else

@@ -47,6 +47,7 @@ Public Class admin_bc_ksMeg_kscc
 
     Protected Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim strErr As String = ""
+        If Not Page.IsValid Then Exit Sub
         '修改场次
         Dim dt As DataTable = dbObj.getDataTable("select * from tb_kscc where ksccID=" & CInt(Request.QueryString("id")))
         Dim dr As DataRow = dt.Rows(0)
@@ -55,7 +56,7 @@ Public Class admin_bc_ksMeg_kscc
         If dbObj.update(dt, "tb_kscc", strErr) Then
             megInfo = "alert('修改场次信息成功！');"
         Else
-            megInfo = "alert('修改场次信息失败！详细原因：" & strErr & "');"
+            megInfo = "alert('修改场次信息失败！详细原因：" & HttpUtility.JavaScriptStringEncode(strErr) & "');"
         End If
     End Sub
 End Class

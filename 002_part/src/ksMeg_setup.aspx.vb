@@ -41,7 +41,7 @@ Public Class admin_bc_ksMeg_setup
         If dbObj.update(dt, "tb_option", strErr) Then
             megInfo = "alert('修改设置信息成功！');"
         Else
-            megInfo = "alert('修改设置信息失败！详细原因：" & strErr & "');"
+            megInfo = "alert('修改设置信息失败！详细原因：" & HttpUtility.JavaScriptStringEncode(strErr) & "');"
         End If
     End Sub
 

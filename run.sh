@@ -8,7 +8,7 @@ ROOT=$PWD
 PORT=${PORT:-8080}
 SITE=$(cd "${SITE:-web}" && pwd)
 if [ -z "$NOBUILD" ]; then
-  for part in 001_part 002_part 003_part 004_part; do dotnet build -nologo -v q "$part/src/App.vbproj"; done
+  for part in Student AdminKsMeg AdminLib Admin; do dotnet build -nologo -v q "src/$part/App.vbproj"; done
 fi
 DB=$SITE/app_data/ksdb.mdb
 [ -f "$DB" ] || sqlite3 "$DB" ".read $SITE/app_data/schema.sql" ".read $SITE/app_data/data.sql"

@@ -4,7 +4,7 @@
 ' The SQL runs as written, but for Jet's "select top N ..." that becomes "select ... limit N" and
 ' Right(...) that becomes "right"(...); the Jet functions the pages' SQL calls (rnd, timer, int,
 ' cstr, right, now) are defined here.
-' It is compiled into 005_part, so it stands in front of System.Data's own OleDb classes.
+' It is compiled into src/Common, so it stands in front of System.Data's own OleDb classes.
 Imports System.Text.RegularExpressions
 Imports Mono.Data.Sqlite
 

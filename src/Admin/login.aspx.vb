@@ -15,7 +15,7 @@ Partial Public Class admin_bc_login
             txtCheckcodes.Focus()
             Exit Sub
         End If
-        Dim adminPwd As String = accdb.ExecuteScalar("select top 1 webLoginPwd from tb_option").ToString.Trim.Trim
+        Dim adminPwd As String = accdb.ExecuteScalar("select top 1 webLoginPwd from tb_option").ToString.Trim
         If adminPwd = txtAdminPwd.Text Then
             Session("adminName") = "admin"
             Session("adminPwd") = txtAdminPwd.Text

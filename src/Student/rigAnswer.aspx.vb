@@ -51,7 +51,6 @@ Partial Class rigAnswer
         Dim jscore As Single = 0
 
         Dim temStr() As String
-        Dim temStr2() As String
         Dim tktAnswer As String
 
         litLeft.Text = ""
